@@ -453,14 +453,16 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Falls back to default.ini when the track has no file of its own. All eight checkboxes are
-    ''' cleared first, so any effect not listed in the file ends up unticked.
+    ''' Falls back to default.ini when the track has no file of its own, and writes default.ini from
+    ''' the current ticks and parameters when there is none yet. All eight checkboxes are cleared
+    ''' first, so any effect not listed in the file ends up unticked.
     ''' </summary>
     Private Sub vstParamFileLoad()
         Dim loadfilename As String = mydocpath & "\vstsave\" & FileListBox1.SelectedItem.ToString & "_" & FileLen(FileListBox1.Path & "\" & FileListBox1.SelectedItem.ToString) & ".ini"
         Dim tmpval(2) As String
         If Dir(loadfilename) = "" Then
             loadfilename = mydocpath & "\vstsave\default.ini"
+            If Dir(loadfilename) = "" Then vstParamFileSave("default")
         End If
         Dim llinestr As String = ReadFile(loadfilename)
         Dim sreader As New System.IO.StringReader(llinestr)
