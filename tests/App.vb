@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Threading
 
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -37,6 +36,11 @@ Module App
         Start(inis)
     End Sub
 
+    ''' <summary>Starts the program afresh in a folder, with ASIO ticked and device 0 chosen.</summary>
+    Public Sub Open(folderPath As String, ParamArray inis() As String)
+        Fresh({"waveplay.ini", folderPath & vbCrLf & "600" & vbCrLf & "100" & vbCrLf & "1" & vbCrLf & "0"}.Concat(inis).ToArray())
+    End Sub
+
     Public Function UI(Of T)(work As Func(Of T)) As T
         Return CType(Main.Invoke(work), T)
     End Function
@@ -62,6 +66,65 @@ Module App
             Thread.Sleep(50)
         Loop
     End Sub
+
+    ''' <summary>Runs a program of the machine and waits for it.</summary>
+    Public Sub Shell(program As String, arguments As String)
+        Process.Start(New ProcessStartInfo(program, arguments) With {.UseShellExecute = False}).WaitForExit()
+    End Sub
+
+    ''' <summary>
+    ''' Makes a folder of tone files, named by their types (ffmpeg writes each type, a .dsf is
+    ''' written here), and returns it.
+    ''' </summary>
+    Public Function Folder(name As String, ParamArray files() As String) As String
+        Dim made As String = Path.Combine(Music, name)
+        Directory.CreateDirectory(made)
+        For Each file As String In files
+            Dim target As String = Path.Combine(made, file)
+            If target.EndsWith(".dsf") Then
+                WriteDsf(target)
+            ElseIf file.StartsWith("bad") Then
+                System.IO.File.WriteAllText(target, "not a sound")
+            Else
+                Shell("ffmpeg", "-v error -y -f lavfi -i sine=frequency=440:duration=0.6 " & target)
+            End If
+        Next
+        Return made
+    End Function
+
+    ''' <summary>A DSD file of 0.4 s: a square wave of 344 Hz in both channels.</summary>
+    Private Sub WriteDsf(target As String)
+        Const Blocks As Integer = 35, BlockSize As Integer = 4096
+        Using writer As New BinaryWriter(File.Create(target))
+            writer.Write(Text.Encoding.ASCII.GetBytes("DSD "))
+            writer.Write(28L) : writer.Write(92L + 2 * Blocks * BlockSize) : writer.Write(0L)
+            writer.Write(Text.Encoding.ASCII.GetBytes("fmt "))
+            writer.Write(52L) : writer.Write(1) : writer.Write(0) : writer.Write(2) : writer.Write(2)
+            writer.Write(2822400) : writer.Write(1) : writer.Write(CLng(Blocks) * BlockSize * 8) : writer.Write(BlockSize) : writer.Write(0)
+            writer.Write(Text.Encoding.ASCII.GetBytes("data"))
+            writer.Write(12L + 2 * Blocks * BlockSize)
+            For block As Integer = 1 To 2 * Blocks
+                writer.Write(Enumerable.Repeat(CByte(255), BlockSize \ 2).Concat(New Byte(BlockSize \ 2 - 1) {}).ToArray())
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>Presses a file of the file list with the mouse, as a user does.</summary>
+    Public Sub Press(index As Integer)
+        Dim spot As Point = UI(Function() Main.FileListBox1.PointToScreen(Main.FileListBox1.GetItemRectangle(index).Location + New Size(5, 5)))
+        Shell("xdotool", "mousemove " & spot.X & " " & spot.Y & " click 1")
+    End Sub
+
+    ''' <summary>The loudest sample that the stand-in ASIO device plays in the next 0.3 s.</summary>
+    Public Function Loudness() As Single
+        Dim speaker As String = Path.Combine(Path.GetTempPath(), "asio-out.raw")
+        Dim before As Long = New FileInfo(speaker).Length
+        Thread.Sleep(300)
+        Dim played As Byte() = File.ReadAllBytes(speaker).Skip(CInt(before)).ToArray()
+        Dim samples(played.Length \ 4 - 1) As Single
+        Buffer.BlockCopy(played, 0, samples, 0, samples.Length * 4)
+        Return If(samples.Length = 0, 0, samples.Max(Function(sample) Math.Abs(sample)))
+    End Function
 
     ''' <summary>Waits for a message box, closes it and returns its text.</summary>
     Public Function Dialog() As String
