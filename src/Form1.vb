@@ -89,28 +89,28 @@ Public Class Form1
         Dim vstformsstr As String
 
         If Not IsNothing(vstForm1) Then
-            vstformsstr = vstformsstr & vstForm1.Left & "," & vstForm1.Top & vstForm1.Width & "," & vstForm1.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm1.Left & "," & vstForm1.Top & "," & vstForm1.Width & "," & vstForm1.Height & vbCrLf
         End If
         If Not IsNothing(vstForm2) Then
-            vstformsstr = vstformsstr & vstForm2.Left & "," & vstForm2.Top & vstForm2.Width & "," & vstForm2.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm2.Left & "," & vstForm2.Top & "," & vstForm2.Width & "," & vstForm2.Height & vbCrLf
         End If
         If Not IsNothing(vstForm3) Then
-            vstformsstr = vstformsstr & vstForm3.Left & "," & vstForm3.Top & vstForm3.Width & "," & vstForm3.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm3.Left & "," & vstForm3.Top & "," & vstForm3.Width & "," & vstForm3.Height & vbCrLf
         End If
         If Not IsNothing(vstForm4) Then
-            vstformsstr = vstformsstr & vstForm4.Left & "," & vstForm4.Top & vstForm4.Width & "," & vstForm4.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm4.Left & "," & vstForm4.Top & "," & vstForm4.Width & "," & vstForm4.Height & vbCrLf
         End If
         If Not IsNothing(vstForm5) Then
-            vstformsstr = vstformsstr & vstForm5.Left & "," & vstForm5.Top & vstForm5.Width & "," & vstForm5.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm5.Left & "," & vstForm5.Top & "," & vstForm5.Width & "," & vstForm5.Height & vbCrLf
         End If
         If Not IsNothing(vstForm6) Then
-            vstformsstr = vstformsstr & vstForm6.Left & "," & vstForm6.Top & vstForm6.Width & "," & vstForm6.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm6.Left & "," & vstForm6.Top & "," & vstForm6.Width & "," & vstForm6.Height & vbCrLf
         End If
         If Not IsNothing(vstForm7) Then
-            vstformsstr = vstformsstr & vstForm7.Left & "," & vstForm7.Top & vstForm7.Width & "," & vstForm7.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm7.Left & "," & vstForm7.Top & "," & vstForm7.Width & "," & vstForm7.Height & vbCrLf
         End If
         If Not IsNothing(vstForm8) Then
-            vstformsstr = vstformsstr & vstForm8.Left & "," & vstForm8.Top & vstForm8.Width & "," & vstForm8.Height & vbCrLf
+            vstformsstr = vstformsstr & vstForm8.Left & "," & vstForm8.Top & "," & vstForm8.Width & "," & vstForm8.Height & vbCrLf
         End If
         WriteFile(mydocpath & "\waveplayvstform.ini", vstformsstr)
     End Sub
@@ -221,6 +221,15 @@ Public Class Form1
         If Dir(mydocpath & "\playtime.ini") <> "" Then
             ComboBox3.Text = Strings.Left(Replace(ReadFile(mydocpath & "\playtime.ini"), vbCrLf, ""), 2)
             ComboBox4.Text = Strings.Right(Replace(ReadFile(mydocpath & "\playtime.ini"), vbCrLf, ""), 2)
+        End If
+        If Dir(mydocpath & "\waveplayvstform.ini") <> "" Then
+            ' One line an effect window, "Left,Top,Width,Height", as Form1_FormClosed writes them.
+            Dim vstforms() As Form2 = {vstForm1, vstForm2, vstForm3, vstForm4, vstForm5, vstForm6, vstForm7, vstForm8}
+            Dim vstformlines() As String = Split(ReadFile(mydocpath & "\waveplayvstform.ini"), vbCrLf)
+            For i As Integer = 0 To Math.Min(7, UBound(vstformlines))
+                Dim vstbounds() As String = Split(vstformlines(i), ",")
+                If UBound(vstbounds) = 3 Then vstforms(i).SetBounds(vstbounds(0), vstbounds(1), vstbounds(2), vstbounds(3))
+            Next
         End If
         If Dir(mydocpath & "\stoper.ini") <> "" Then
             CheckBox1.Checked = True
@@ -804,7 +813,9 @@ Public Class Form1
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        System.Diagnostics.Process.Start(FileListBox1.Path)
+        ' Mono's Process.Start of a folder does not reach the desktop's opener, so the folder is
+        ' handed to xdg-open.
+        System.Diagnostics.Process.Start("xdg-open", """" & FileListBox1.Path & """")
     End Sub
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click

@@ -109,10 +109,14 @@ Module App
         End Using
     End Sub
 
-    ''' <summary>Presses a file of the file list with the mouse, as a user does.</summary>
-    Public Sub Press(index As Integer)
-        Dim spot As Point = UI(Function() Main.FileListBox1.PointToScreen(Main.FileListBox1.GetItemRectangle(index).Location + New Size(5, 5)))
-        Shell("xdotool", "mousemove " & spot.X & " " & spot.Y & " click 1")
+    ''' <summary>
+    ''' Moves the mouse to an entry of a list (the file list unless named) and does there what
+    ''' xdotool is told, as a user does: by default a click.
+    ''' </summary>
+    Public Sub Press(index As Integer, Optional list As ListBox = Nothing, Optional mouse As String = "click 1")
+        list = If(list, Main.FileListBox1)
+        Dim spot As Point = UI(Function() list.PointToScreen(list.GetItemRectangle(index).Location + New Size(5, 5)))
+        Shell("xdotool", "mousemove " & spot.X & " " & spot.Y & " " & mouse)
     End Sub
 
     ''' <summary>The loudest sample that the stand-in ASIO device plays in the next 0.3 s.</summary>
