@@ -1,6 +1,19 @@
 Imports System.Reflection
 
-<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: Xunit.CollectionBehavior(Xunit.CollectionBehavior.CollectionPerAssembly, DisableTestParallelization:=True)>
+<Assembly: Xunit.TestCaseOrderer("WavePlay8.Tests.DragLast", "WavePlay8.Tests")>
+
+''' <summary>
+''' Runs the test that drags a file last: after a drag, Mono hands the old drag's data to the drops
+''' that later presses make, which would move the browsers of the programs that later tests start.
+''' </summary>
+Public Class DragLast
+    Implements Xunit.Sdk.ITestCaseOrderer
+
+    Public Function OrderTestCases(Of T As Xunit.Abstractions.ITestCase)(testCases As IEnumerable(Of T)) As IEnumerable(Of T) Implements Xunit.Sdk.ITestCaseOrderer.OrderTestCases
+        Return testCases.OrderBy(Function(testCase) testCase.TestMethod.Method.Name.Contains("Dragged"))
+    End Function
+End Class
 
 ''' <summary>
 ''' Runs the program as its own start does (My.MyApplication.Main on a thread of its own) in the
@@ -14,7 +27,7 @@ Module App
 
     ''' <summary>Closes the running program, writes the given ini files (name, text) and starts it.</summary>
     Public Sub Start(ParamArray inis() As String)
-        If Main IsNot Nothing Then UI(Sub() Main.Close())
+        If Main IsNot Nothing AndAlso Main.IsHandleCreated Then UI(AddressOf Close)
         Main = Nothing
         Directory.CreateDirectory(Home)
         For i As Integer = 0 To inis.Length - 1 Step 2
@@ -28,9 +41,17 @@ Module App
         WaitFor(Function() Field("kidoflag"))
     End Sub
 
+    ''' <summary>Closes the window as a user does, and with it the effect windows.</summary>
+    Private Sub Close()
+        Main.Close()
+        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+            form.Dispose()
+        Next
+    End Sub
+
     ''' <summary>Starts the program afresh with no settings.</summary>
     Public Sub Fresh(ParamArray inis() As String)
-        If Main IsNot Nothing Then UI(Sub() Main.Close())
+        If Main IsNot Nothing AndAlso Main.IsHandleCreated Then UI(AddressOf Close)
         Main = Nothing
         If Directory.Exists(Home) Then Directory.Delete(Home, True)
         Start(inis)
@@ -73,8 +94,8 @@ Module App
     End Sub
 
     ''' <summary>
-    ''' Makes a folder of tone files, named by their types (ffmpeg writes each type, a .dsf is
-    ''' written here), and returns it.
+    ''' Makes a folder of tone files of 0.6 s (4 s for a name starting "long"), of the types their
+    ''' names end in (ffmpeg writes each type, a .dsf is written here), and returns it.
     ''' </summary>
     Public Function Folder(name As String, ParamArray files() As String) As String
         Dim made As String = Path.Combine(Music, name)
@@ -86,7 +107,7 @@ Module App
             ElseIf file.StartsWith("bad") Then
                 System.IO.File.WriteAllText(target, "not a sound")
             Else
-                Shell("ffmpeg", "-v error -y -f lavfi -i sine=frequency=440:duration=0.6 " & target)
+                Shell("ffmpeg", "-v error -y -f lavfi -i sine=frequency=440:duration=" & If(file.StartsWith("long"), 4, 0.6) & " " & target)
             End If
         Next
         Return made
@@ -111,12 +132,13 @@ Module App
 
     ''' <summary>
     ''' Moves the mouse to an entry of a list (the file list unless named) and does there what
-    ''' xdotool is told, as a user does: by default a click.
+    ''' xdotool is told, as a user does: by default a click. It waits first, so that the press
+    ''' does not make a double click with the one before.
     ''' </summary>
     Public Sub Press(index As Integer, Optional list As ListBox = Nothing, Optional mouse As String = "click 1")
         list = If(list, Main.FileListBox1)
         Dim spot As Point = UI(Function() list.PointToScreen(list.GetItemRectangle(index).Location + New Size(5, 5)))
-        Shell("xdotool", "mousemove " & spot.X & " " & spot.Y & " " & mouse)
+        Shell("xdotool", "mousemove 0 0 sleep 0.6 mousemove " & spot.X & " " & spot.Y & " " & mouse)
     End Sub
 
     ''' <summary>The loudest sample that the stand-in ASIO device plays in the next 0.3 s.</summary>

@@ -72,17 +72,18 @@ End Class
 
 ''' <summary>
 ''' The names of the files in Path that match Pattern, a ";"-separated list of wildcards matched
-''' without regard to case. Setting either refreshes the list; a folder that does not exist throws.
+''' without regard to case. Setting Pattern, or Path to another folder, refreshes the list; a folder
+''' that does not exist throws.
 ''' </summary>
 Public Class FileListBox
     Inherits ListBox
 
-    Private folder As String = Directory.GetCurrentDirectory()
+    Private folder As String
     Private patterns As String = "*.*"
 
     Public Sub New()
         Sorted = True
-        Path = folder
+        Path = Directory.GetCurrentDirectory()
     End Sub
 
     Public Property Path As String
@@ -90,18 +91,7 @@ Public Class FileListBox
             Return folder
         End Get
         Set(value As String)
-            Dim files As String() = Directory.GetFiles(value)
-            folder = value
-            Items.Clear()
-            For Each file As String In files
-                Dim name As String = System.IO.Path.GetFileName(file)
-                For Each wildcard As String In Split(patterns, ";")
-                    If LCase(name) Like LCase(wildcard) Then
-                        Items.Add(name)
-                        Exit For
-                    End If
-                Next
-            Next
+            If value <> folder Then Fill(value)
         End Set
     End Property
 
@@ -111,7 +101,22 @@ Public Class FileListBox
         End Get
         Set(value As String)
             patterns = value
-            Path = folder
+            Fill(folder)
         End Set
     End Property
+
+    Private Sub Fill(value As String)
+        Dim files As String() = Directory.GetFiles(value)
+        folder = value
+        Items.Clear()
+        For Each file As String In files
+            Dim name As String = System.IO.Path.GetFileName(file)
+            For Each wildcard As String In Split(patterns, ";")
+                If LCase(name) Like LCase(wildcard) Then
+                    Items.Add(name)
+                    Exit For
+                End If
+            Next
+        Next
+    End Sub
 End Class
