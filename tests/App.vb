@@ -22,7 +22,7 @@ End Class
 Module App
     Public Main As Form1
     Public ReadOnly Home As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "/waveplay8"
-    Public ReadOnly Music As String = Path.Combine(Path.GetTempPath(), "waveplay8-music")
+    Public ReadOnly Music As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "/music"
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     ''' <summary>Closes the running program, writes the given ini files (name, text) and starts it.</summary>

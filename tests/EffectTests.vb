@@ -50,17 +50,17 @@ Public Class EffectTests
     End Sub
 
     <Fact>
-    Public Sub UntickingBypassesAnEffectAndTickingEnablesItAgain()
+    Public Sub AnUntickedEffectIsBypassedEvenWhenTheTicksDoNotChangeAndTickingEnablesIt()
         Dim music As String = Folder("ticks", "long.wav")
         Open(music, "vsts.ini", Plugins("Gain"))
-        File.WriteAllText(SettingsOf(music, "long.wav"), "enabledvst:Gain" & vbCrLf & "Gain~~0~~0.25" & vbCrLf)
+        File.WriteAllText(SettingsOf(music, "long.wav"), "Gain~~0~~0.25" & vbCrLf)
         Press(0)
         WaitFor(Function() Loudness() > 0.01F)
-        Assert.InRange(Loudness(), 0.015F, 0.025F)
-        UI(Sub() Effects.CheckBox1.Checked = False)
         Assert.InRange(Loudness(), 0.08F, 0.09F)
         UI(Sub() Effects.CheckBox1.Checked = True)
         Assert.InRange(Loudness(), 0.015F, 0.025F)
+        UI(Sub() Effects.CheckBox1.Checked = False)
+        Assert.InRange(Loudness(), 0.08F, 0.09F)
     End Sub
 
     <Fact>
