@@ -8,7 +8,7 @@ Public Class StartTests
         Assert.True(Directory.Exists(Home & "/vstsave"))
         Start("waveplay.ini", Path.GetTempPath() & vbCrLf & "40" & vbCrLf & "-5" & vbCrLf & "1" & vbCrLf & "0",
               "waveplayfl.ini", "/tmp" & vbCrLf & "/" & vbCrLf,
-              "stoptime.ini", "0730", "playtime.ini", "2250", "stoper.ini", "")
+              "stoptime.ini", "0730", "playtime.ini", "2250", "stoper.ini", "", "waveplayvstform.ini", "10,20,300,100" & vbCrLf)
         UI(Sub()
                Assert.NotNull(Main.Icon)
                Assert.Equal(Path.GetTempPath().TrimEnd("/"c), Main.FileListBox1.Path.TrimEnd("/"c))
@@ -19,6 +19,7 @@ Public Class StartTests
                Assert.Equal({"07", "30", "22", "50"}, {Main.ComboBox1.Text, Main.ComboBox2.Text, Main.ComboBox3.Text, Main.ComboBox4.Text})
                Assert.True(Main.CheckBox1.Checked)
                Assert.False(Main.CheckBox2.Checked)
+               Assert.Equal(New Rectangle(10, 20, 300, 100), CType(Field("vstForm1"), Form2).Bounds)
            End Sub)
     End Sub
 

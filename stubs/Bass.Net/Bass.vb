@@ -64,10 +64,7 @@ Namespace Global.Un4seen.Bass
         End Function
 
         Public Shared Function BASS_Init(device As Integer, freq As Integer, flags As Integer, win As IntPtr, clsid As Object) As Boolean
-            Try
-                BASS_DSD_SetDecoder(decodeForDsd)
-            Catch ex As DllNotFoundException
-            End Try
+            BASS_DSD_SetDecoder(decodeForDsd)
             Return Result(True, BASSError.BASS_OK)
         End Function
 
