@@ -27,8 +27,7 @@ Module App
 
     ''' <summary>Closes the running program, writes the given ini files (name, text) and starts it.</summary>
     Public Sub Start(ParamArray inis() As String)
-        If Main IsNot Nothing AndAlso Main.IsHandleCreated Then UI(AddressOf Close)
-        Main = Nothing
+        Close()
         Directory.CreateDirectory(Home)
         For i As Integer = 0 To inis.Length - 1 Step 2
             File.WriteAllText(Path.Combine(Home, inis(i)), inis(i + 1))
@@ -41,18 +40,22 @@ Module App
         WaitFor(Function() Field("kidoflag"))
     End Sub
 
-    ''' <summary>Closes the window as a user does, and with it the effect windows.</summary>
+    ''' <summary>Closes the running window as a user does, and with it the effect windows.</summary>
     Private Sub Close()
-        Main.Close()
-        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-            form.Dispose()
-        Next
+        If Main IsNot Nothing AndAlso Main.IsHandleCreated Then
+            UI(Sub()
+                   Main.Close()
+                   For Each form As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                       form.Dispose()
+                   Next
+               End Sub)
+        End If
+        Main = Nothing
     End Sub
 
     ''' <summary>Starts the program afresh with no settings.</summary>
     Public Sub Fresh(ParamArray inis() As String)
-        If Main IsNot Nothing AndAlso Main.IsHandleCreated Then UI(AddressOf Close)
-        Main = Nothing
+        Close()
         If Directory.Exists(Home) Then Directory.Delete(Home, True)
         Start(inis)
     End Sub
