@@ -786,11 +786,11 @@ Public Class Form1
 
     ''' <summary>
     ''' A dropped file, including one dragged from this list, switches all three browsers to its
-    ''' folder. The folder is the text before the last "\".
+    ''' folder. The folder is the text before the last "\" or "/".
     ''' </summary>
     Private Sub FileListBox1_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FileListBox1.DragDrop
         Dim dropfilesstring As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
-        Dim dirname = Strings.Left(dropfilesstring(0).ToString, InStrRev(dropfilesstring(0).ToString, "\") - 1)
+        Dim dirname = Strings.Left(dropfilesstring(0).ToString, Math.Max(InStrRev(dropfilesstring(0).ToString, "\"), InStrRev(dropfilesstring(0).ToString, "/")) - 1)
 
         DriveListBox1.Drive = dirname
         DirListBox1.Path = dirname

@@ -47,6 +47,20 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AFileDroppedFromAnotherProgramMovesTheBrowsersToItsFolder()
+        Dim music As String = Folder("drop", "a.wav")
+        Dim other As String = Folder("drop/sub", "z.wav")
+        Fresh()
+        UI(Sub()
+               ' This machine has one drive, so another entry is chosen first for the drop to leave.
+               Main.DriveListBox1.SelectedIndex = Main.DriveListBox1.Items.Add(music)
+               Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, {other & "/z.wav"}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+               GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.FileListBox1, {drop})
+               Assert.Equal({"/", other, other}, {Main.DriveListBox1.Drive, Main.DirListBox1.Path, Main.FileListBox1.Path})
+           End Sub)
+    End Sub
+
+    <Fact>
     Public Sub FavouritesAreAddedChosenRemovedAndKept()
         Dim music As String = Folder("favourites", "a.wav")
         Dim gone As String = Folder("gone")
