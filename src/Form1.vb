@@ -189,7 +189,7 @@ Public Class Form1
                     CheckBox4.Checked = False
                 End If
             End If
-            If UBound(wpipara) >= 4 Then
+            If UBound(wpipara) >= 4 And CheckBox4.Checked = True Then
                 ListBox2.SelectedIndex = wpipara(4)
 
             End If

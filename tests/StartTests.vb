@@ -133,6 +133,11 @@ Public Class StartTests
         Assert.Equal(0, UI(Function() Main.ListBox2.SelectedIndex))
         Press(0)
         WaitFor(Function() Loudness() > 0.05F)
+        ' With ASIO unticked the device list is empty, so the saved device is not restored.
+        UI(Sub() Main.CheckBox4.Checked = False)
+        Start()
+        Assert.False(UI(Function() Main.CheckBox4.Checked))
+        Assert.Equal({music}, UI(Function() Main.ListBox1.Items.Cast(Of Object)().ToArray()))
     End Sub
 
 End Class
