@@ -644,10 +644,12 @@ Public Class Form1
         If CheckBox4.Checked = True Then
             Dim targettime As String
             ' Advances to the next file and wraps to index 0 after the last one. With CheckBox3
-            ' ("repeat this track") ticked the index is kept, so the same file plays again.
+            ' ("repeat this track") ticked the index is kept, so the same file plays again. When no
+            ' file is selected then (the list shows an empty folder, or another folder with repeat
+            ' ticked), nothing plays.
             If CommandToTimer = "PLAYNEXT" Then
 
-                If CheckBox3.Checked = False Then
+                If CheckBox3.Checked = False And FileListBox1.Items.Count <> 0 Then
                     If FileListBox1.SelectedIndex = FileListBox1.Items.Count - 1 Then
                         FileListBox1.SelectedIndex = 0
                     Else
@@ -655,7 +657,7 @@ Public Class Form1
                     End If
                 End If
                 CommandToTimer = ""
-                PlaybyASIO()
+                If FileListBox1.SelectedItems.Count <> 0 Then PlaybyASIO()
             ElseIf CommandToTimer = "STOP" Then
                 BassAsio.BASS_ASIO_Stop()
                 CommandToTimer = ""
@@ -1118,7 +1120,7 @@ Public Class Form1
     End Sub
 
     Private Sub Button6_Click(sender As System.Object, e As System.EventArgs) Handles Button6.Click
-        vstParamFileSave()
+        If FileListBox1.SelectedItems.Count <> 0 Then vstParamFileSave()
     End Sub
 
     Private Sub TextBox1_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBox1.TextChanged

@@ -67,6 +67,9 @@ Public Class EffectTests
     Public Sub SaveVstKeepsTheTrackOwnTicksAndValuesOthersGetTheDefault()
         Dim music As String = Folder("savevst", "long1.wav", "long2.wav")
         Open(music, "vsts.ini", Plugins("Echo", "Gain"))
+        ' With no file selected there is nothing to save for.
+        UI(Sub() Main.Button6.PerformClick())
+        Assert.Empty(Directory.GetFiles(Home & "/vstsave"))
         Press(0)
         WaitFor(Function() Field("stream") <> 0)
         UI(Sub()

@@ -57,6 +57,16 @@ Public Class PlaybackTests
         Dim stream As Integer = Field("stream")
         WaitFor(Function() Field("stream") <> stream)
         Assert.Equal(1, UI(Function() Main.FileListBox1.SelectedIndex))
+        ' With the list moved to a folder of no files, the end plays nothing and the program goes on.
+        Dim none As String = Folder("none")
+        UI(Sub()
+               Main.CheckBox3.Checked = False
+               Main.DirListBox1.Path = none
+           End Sub)
+        stream = Field("stream")
+        WaitFor(Function() Loudness() = 0)
+        Thread.Sleep(1000)
+        Assert.Equal(stream, UI(Function() Field("stream")))
     End Sub
 
     <Fact>
