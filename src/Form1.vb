@@ -322,42 +322,42 @@ Public Class Form1
     ''' </summary>
     Private Sub vstParamSave()
 
-        If CStr(vstHandle1 & "") <> "" Then
+        If vstHandle1 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle1) - 1
                 tempVSTparams1(parami) = BassVst.BASS_VST_GetParam(vstHandle1, parami)
             Next parami
         End If
-        If CStr(vstHandle2 & "") <> "" Then
+        If vstHandle2 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle2) - 1
                 tempVSTparams2(parami) = BassVst.BASS_VST_GetParam(vstHandle2, parami)
             Next parami
         End If
-        If CStr(vstHandle3 & "") <> "" Then
+        If vstHandle3 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle3) - 1
                 tempVSTparams3(parami) = BassVst.BASS_VST_GetParam(vstHandle3, parami)
             Next parami
         End If
-        If CStr(vstHandle4 & "") <> "" Then
+        If vstHandle4 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle4) - 1
                 tempVSTparams4(parami) = BassVst.BASS_VST_GetParam(vstHandle4, parami)
             Next parami
         End If
-        If CStr(vstHandle5 & "") <> "" Then
+        If vstHandle5 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle5) - 1
                 tempVSTparams5(parami) = BassVst.BASS_VST_GetParam(vstHandle5, parami)
             Next parami
         End If
-        If CStr(vstHandle6 & "") <> "" Then
+        If vstHandle6 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle6) - 1
                 tempVSTparams6(parami) = BassVst.BASS_VST_GetParam(vstHandle6, parami)
             Next parami
         End If
-        If CStr(vstHandle7 & "") <> "" Then
+        If vstHandle7 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle7) - 1
                 tempVSTparams7(parami) = BassVst.BASS_VST_GetParam(vstHandle7, parami)
             Next parami
         End If
-        If CStr(vstHandle8 & "") <> "" Then
+        If vstHandle8 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle8) - 1
                 tempVSTparams8(parami) = BassVst.BASS_VST_GetParam(vstHandle8, parami)
             Next parami
@@ -409,49 +409,49 @@ Public Class Form1
             End If
 
         End With
-        If CStr(vstHandle1 & "") <> "" Then
+        If vstHandle1 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle1) - 1
                 tempVSTparams1(parami) = BassVst.BASS_VST_GetParam(vstHandle1, parami)
                 objWriter.Write(tempVSTname1 & "~~" & parami & "~~" & tempVSTparams1(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle2 & "") <> "" Then
+        If vstHandle2 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle2) - 1
                 tempVSTparams2(parami) = BassVst.BASS_VST_GetParam(vstHandle2, parami)
                 objWriter.Write(tempVSTname2 & "~~" & parami & "~~" & tempVSTparams2(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle3 & "") <> "" Then
+        If vstHandle3 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle3) - 1
                 tempVSTparams3(parami) = BassVst.BASS_VST_GetParam(vstHandle3, parami)
                 objWriter.Write(tempVSTname3 & "~~" & parami & "~~" & tempVSTparams3(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle4 & "") <> "" Then
+        If vstHandle4 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle4) - 1
                 tempVSTparams4(parami) = BassVst.BASS_VST_GetParam(vstHandle4, parami)
                 objWriter.Write(tempVSTname4 & "~~" & parami & "~~" & tempVSTparams4(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle5 & "") <> "" Then
+        If vstHandle5 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle5) - 1
                 tempVSTparams5(parami) = BassVst.BASS_VST_GetParam(vstHandle5, parami)
                 objWriter.Write(tempVSTname5 & "~~" & parami & "~~" & tempVSTparams5(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle6 & "") <> "" Then
+        If vstHandle6 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle6) - 1
                 tempVSTparams6(parami) = BassVst.BASS_VST_GetParam(vstHandle6, parami)
                 objWriter.Write(tempVSTname6 & "~~" & parami & "~~" & tempVSTparams6(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle7 & "") <> "" Then
+        If vstHandle7 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle7) - 1
                 tempVSTparams7(parami) = BassVst.BASS_VST_GetParam(vstHandle7, parami)
                 objWriter.Write(tempVSTname7 & "~~" & parami & "~~" & tempVSTparams7(parami).ToString & vbCrLf)
             Next parami
         End If
-        If CStr(vstHandle8 & "") <> "" Then
+        If vstHandle8 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle8) - 1
                 tempVSTparams8(parami) = BassVst.BASS_VST_GetParam(vstHandle8, parami)
                 objWriter.Write(tempVSTname8 & "~~" & parami & "~~" & tempVSTparams8(parami).ToString & vbCrLf)
@@ -559,47 +559,47 @@ Public Class Form1
 
 
     Private Sub vstParamLoad()
-        If CStr(vstHandle1 & "") <> "" Then
+        If vstHandle1 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle1) - 1
                 BassVst.BASS_VST_SetParam(vstHandle1, parami, tempVSTparams1(parami))
             Next parami
         End If
-        If CStr(vstHandle2 & "") <> "" Then
+        If vstHandle2 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle2) - 1
                 BassVst.BASS_VST_SetParam(vstHandle2, parami, tempVSTparams2(parami))
             Next parami
         End If
-        If CStr(vstHandle3 & "") <> "" Then
+        If vstHandle3 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle3) - 1
                 BassVst.BASS_VST_SetParam(vstHandle3, parami, tempVSTparams3(parami))
             Next parami
         End If
-        If CStr(vstHandle4 & "") <> "" Then
+        If vstHandle4 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle4) - 1
                 BassVst.BASS_VST_SetParam(vstHandle4, parami, tempVSTparams4(parami))
             Next parami
         End If
-        If CStr(vstHandle5 & "") <> "" Then
+        If vstHandle5 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle5) - 1
                 BassVst.BASS_VST_SetParam(vstHandle5, parami, tempVSTparams5(parami))
             Next parami
         End If
-        If CStr(vstHandle5 & "") <> "" Then
+        If vstHandle5 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle5) - 1
                 BassVst.BASS_VST_SetParam(vstHandle5, parami, tempVSTparams5(parami))
             Next parami
         End If
-        If CStr(vstHandle6 & "") <> "" Then
+        If vstHandle6 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle6) - 1
                 BassVst.BASS_VST_SetParam(vstHandle6, parami, tempVSTparams6(parami))
             Next parami
         End If
-        If CStr(vstHandle7 & "") <> "" Then
+        If vstHandle7 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle7) - 1
                 BassVst.BASS_VST_SetParam(vstHandle7, parami, tempVSTparams7(parami))
             Next parami
         End If
-        If CStr(vstHandle8 & "") <> "" Then
+        If vstHandle8 & "" <> "" Then
             For parami = 0 To BassVst.BASS_VST_GetParamCount(vstHandle8) - 1
                 BassVst.BASS_VST_SetParam(vstHandle8, parami, tempVSTparams8(parami))
             Next parami
@@ -686,10 +686,10 @@ Public Class Form1
             ' playdate holds today's date once the play timer has fired, so playback starts at
             ' most once per day. A file must be selected because PlaybyASIO plays
             ' FileListBox1.SelectedItem.
-            If (playdate <> CDate(Now.Date).ToString) And (Dir(mydocpath & "\playtime.ini") <> "") And (Dir(mydocpath & "\player.ini") <> "") And FileListBox1.SelectedItems.Count <> 0 Then
+            If (playdate <> Now.Date.ToString) And (Dir(mydocpath & "\playtime.ini") <> "") And (Dir(mydocpath & "\player.ini") <> "") And FileListBox1.SelectedItems.Count <> 0 Then
                 targettime = ComboBox3.Text & ":" & ComboBox4.Text
                 If Strings.Left(Now.TimeOfDay.ToString, 5) = targettime Then
-                    playdate = CDate(Now.Date).ToString
+                    playdate = Now.Date.ToString
                     PlaybyASIO()
                 End If
             End If
@@ -792,7 +792,7 @@ Public Class Form1
     ''' </summary>
     Private Sub FileListBox1_DragDrop(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles FileListBox1.DragDrop
         Dim dropfilesstring As String() = CType(e.Data.GetData(DataFormats.FileDrop, False), String())
-        Dim dirname = Strings.Left(dropfilesstring(0).ToString, Math.Max(InStrRev(dropfilesstring(0).ToString, "\"), InStrRev(dropfilesstring(0).ToString, "/")) - 1)
+        Dim dirname = Strings.Left(dropfilesstring(0), Math.Max(InStrRev(dropfilesstring(0), "\"), InStrRev(dropfilesstring(0), "/")) - 1)
 
         DriveListBox1.Drive = dirname
         DirListBox1.Path = dirname
