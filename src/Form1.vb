@@ -133,7 +133,7 @@ Public Class Form1
         Next i
         Dim data As String() = New String() {lbItems.Items(cnt)}
         Dim doData As DataObject = New DataObject(DataFormats.FileDrop, data)
-        Dim dde As DragDropEffects = lb.DoDragDrop(doData, DragDropEffects.Copy)
+        lb.DoDragDrop(doData, DragDropEffects.Copy)
         If CheckBox4.Checked = False Then
             CommandToTimer = "PLAY"
         Else
